@@ -1,0 +1,68 @@
+' Declares the controls of a form for changing product prices in bulk and loads the migration
+' state the form works from. CargarDatosMigracion reads a configuration flag and the first row of
+' a generations query into the shared fields _boolSetting and _currentTax. The cancel handler sets
+' _instance to DialogResults.Null before closing, so code that reads _instance after the form
+' closes can tell that the user cancelled.
+Imports Declarações
+Imports Utilidades
+Imports PanelTactil
+Imports EmbeddedData
+
+Partial Public Class frm_Precios
+    Inherits System.Windows.Forms.Form
+
+    ''' <summary>
+    ''' Sets _boolSetting from either the migration-load or the regeneration-load setting, and sets
+    ''' _currentTax to empty or to the row's FechaGeneracion, depending on NumeroRegeneracion.
+    ''' </summary>
+    Public Sub CargarDatosMigracion()
+
+        ' Defaults are set before the query, so they stay in place when the query returns no row
+        ' or NumeroRegeneracion matches none of the compared values.
+        _currentTax = ""
+        _boolSetting = (Configuracion.LeerConfiguracion(Variables.COM_CargaMigracion) <> 0)
+
+        ' Only the first row is read, and any further rows are ignored.
+        Dim tabla As DataTableReader = Database.ConsultaBD_DataTableReader(consultaGeneracionesIncrementales)
+        If tabla.Read Then
+
+            ' A null NumeroRegeneracion must be tested here, before the string comparisons below,
+            ' and keeps the migration-load defaults.
+            If IsDBNull(tabla("NumeroRegeneracion")) Then
+                _boolSetting = (Configuracion.LeerConfiguracion(Variables.COM_CargaMigracion) <> 0)
+                _currentTax = ""
+            Else
+                ' An empty NumeroRegeneracion gives the same result as null. It then fails both
+                ' comparisons below, so the defaults are not overwritten.
+                If tabla("NumeroRegeneracion") = "" Then
+                    _boolSetting = (Configuracion.LeerConfiguracion(Variables.COM_CargaMigracion) <> 0)
+                    _currentTax = ""
+                End If
+
+                ' A value equal to CadenaGeneracion or CadenaRegeneracion switches to the
+                ' regeneration-load setting and takes FechaGeneracion as text. Both cases set
+                ' identical values.
+                If tabla("NumeroRegeneracion") = CadenaGeneracion Then
+                    _boolSetting = (Configuracion.LeerConfiguracion(Variables.COM_CargaRegeneracion) <> 0)
+                    _currentTax = CStr(tabla("FechaGeneracion"))
+                End If
+                If tabla("NumeroRegeneracion") = CadenaRegeneracion Then
+                    _boolSetting = (Configuracion.LeerConfiguracion(Variables.COM_CargaRegeneracion) <> 0)
+                    _currentTax = CStr(tabla("FechaGeneracion"))
+                End If
+            End If
+
+        End If
+    End Sub
+
+    ''' <summary>
+    ''' One handler serves both cmdCancelar and cmd_Salir, so the two buttons end the form the same
+    ''' way.
+    ''' </summary>
+    Private Sub OnCancelarClick(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles cmdCancelar.Click, cmd_Salir.Click
+        _instance = DialogResults.Null
+
+        Me.Close()
+
+    End Sub
+End Class
