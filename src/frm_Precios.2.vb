@@ -144,12 +144,12 @@ Partial Public Class frm_Precios
         Dim CadenaNombreBD As String = ""
         ' A DataSource of "C:\Datos\Precios.mdb" gives "Precios". If the connection string
         ' contains "mdf" or "sql" in any case, the Database property is used instead. Either
-        ' result is upper-cased, for example to "PRECIOS".
+        ' result keeps its case, so markers such as "ivaOk" can be found in it.
         CadenaNombreBD = Split(Path.GetFileName(OleConnection.DataSource), ".")(0)
         If LCase(Database._conexion.ConnectionString).Contains("mdf") Or LCase(Database._conexion.ConnectionString).Contains("sql") Then
             CadenaNombreBD = OleConnection.Database
         End If
-        Return UCase(CadenaNombreBD)
+        Return CadenaNombreBD
     End Function
 
 End Class

@@ -245,7 +245,7 @@ Partial Public Class frm_Precios
         If oUtil.ObtenerTipoLic = 1 Then
             Dim frmCad As New Avisos.frmModCaducado(OleConnection, LicenseKey, ProductCode, _resizer, AppName)
             frmCad.ShowDialog()
-            _instance = False
+            _instance = Nothing
             Me.Close()
             Exit Sub
         End If

@@ -1,5 +1,5 @@
 ' Changes a VAT percentage across the database from a grid of tax rates. Clicking a grid row
-' copies its Porc_Iva into txtOrigen and shows the change panel. CambiaImpuestos then turns the
+' copies its rate (column tipo) into txtOrigen and shows the change panel. CambiaImpuestos then turns the
 ' old and new values into invariant numeric literals and runs UPDATE statements through
 ' Database.GrabacionBD, advancing BarraCambio as it goes. TaxType decides which invoice-line
 ' tables are updated and how their names are written. It then reloads the grid and hides the
@@ -120,7 +120,7 @@ Partial Public Class frm_Precios
         'Salvaguardamos las cabeceras del datagridview
         If e.RowIndex > -1 Then
             'Llenamos los txtbox
-            txtOrigen.Text = gridImpuestos.Rows(e.RowIndex).Cells("Porc_Iva").Value.ToString
+            txtOrigen.Text = gridImpuestos.Rows(e.RowIndex).Cells("tipo").Value.ToString
             txtNuevo.Text = ""
 
             'Obligamos a veces a mostrarse el panel.

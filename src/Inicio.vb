@@ -1,0 +1,5 @@
+Module Inicio
+    Sub Main()
+        Application.Run(New frm_Precios())
+    End Sub
+End Module
