@@ -30,14 +30,14 @@ Namespace Global.System.Data.OleDb
             Get
                 Dim partes As New DbConnectionStringBuilder()
                 partes.ConnectionString = _cadena
-                If partes.ContainsKey("Data Source") Then Return CStr(partes("Data Source"))
+                If partes.ContainsKey("Data Source") Then Return CStr(partes("Data Source")).Replace("\"c, Path.DirectorySeparatorChar)
                 Return ""
             End Get
         End Property
 
         Public Overrides ReadOnly Property Database As String
             Get
-                Return Path.GetFileNameWithoutExtension(DataSource.Replace("\"c, Path.DirectorySeparatorChar))
+                Return Path.GetFileNameWithoutExtension(DataSource)
             End Get
         End Property
 
@@ -54,7 +54,7 @@ Namespace Global.System.Data.OleDb
         End Property
 
         Public Overrides Sub Open()
-            Dim ruta As String = Path.Combine(AppDomain.CurrentDomain.BaseDirectory, DataSource.Replace("\"c, Path.DirectorySeparatorChar))
+            Dim ruta As String = Path.Combine(AppDomain.CurrentDomain.BaseDirectory, DataSource)
             _sqlite.ConnectionString = "Data Source=" & ruta & ";FailIfMissing=True"
             _sqlite.Open()
         End Sub
