@@ -5,10 +5,7 @@ Imports System.IO
 
 Namespace Global.Utilidades
     Public Class Redimensionar
-        Private ReadOnly _conexion As OleDbConnection
-
         Public Sub New(conexion As OleDbConnection, disco As String, procesador As String)
-            _conexion = conexion
         End Sub
 
         Public Sub ObtenerDimensiones(ByRef ancho As Double, ByRef alto As Double)
