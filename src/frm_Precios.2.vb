@@ -104,14 +104,17 @@ Partial Public Class frm_Precios
         Dim CadConexion As String = StringTable.GetString(141) & Application.StartupPath & "\Datos\Precios.mdb"
         Dim Conexion As New OleDbConnection(CadConexion)
         Conexion.Open()
-        Dim BD As New ConexionBD(Conexion)
-        Dim datos As DataTableReader
-        datos = BD.ConsultaBD_DataTableReader("Select * from Precios")
-        If datos.Read Then
-            disco = datos("Disco")
-            procesador = datos("Proc")
-        End If
-        Conexion.Close()
+        Try
+            Dim BD As New ConexionBD(Conexion)
+            Dim datos As DataTableReader
+            datos = BD.ConsultaBD_DataTableReader("Select * from Precios")
+            If datos.Read Then
+                disco = datos("Disco")
+                procesador = datos("Proc")
+            End If
+        Finally
+            Conexion.Close()
+        End Try
     End Sub
 
     Private Sub ApplyTranslation()
@@ -134,9 +137,10 @@ Partial Public Class frm_Precios
 
         OleConnection = New OleDbConnection(strData)
         Try
-            ' Any failure to open is caught and ignored, which leaves the connection closed.
+            ' A failure to open is passed on to the caller, so no closed connection is used unnoticed.
             OleConnection.Open()
         Catch ex As Exception
+            Throw
         End Try
     End Sub
 

@@ -66,34 +66,34 @@ Partial Public Class frm_Precios
 
             ' Without rounding, the raw Double results are written as they are.
             If optSinRedondeo.Checked Then
-                costeNuevo = drd("ptecostesiniva") + (drd("ptecostesiniva") * _precioDec)
-                nprecio = drd("ptevtasiniva") + (drd("ptevtasiniva") * _margenDec)
+                costeNuevo = drd("ptecostesiniva") + (drd("ptecostesiniva") * _precioCosteDec)
+                nprecio = drd("ptevtasiniva") + (drd("ptevtasiniva") * _precioDec)
 
-                cadUpdate = ", ncostesiniva=" & costeNuevo & " "
-                cadUpdate = cadUpdate & ", nventasiniva=" & nprecio & " "
+                cadUpdate = ", ncostesiniva=" & costeNuevo.ToString(Globalization.CultureInfo.InvariantCulture) & " "
+                cadUpdate = cadUpdate & ", nventasiniva=" & nprecio.ToString(Globalization.CultureInfo.InvariantCulture) & " "
 
                 ' The margin is recalculated only in sale-price mode; in cost mode nmargen is left
                 ' out of the update.
                 If _defaultString = Ventas_Sel Then
-                    nmargen = drd("nmargen") + (drd("nmargen") * _precioCosteDec)
-                    cadUpdate = cadUpdate & ", nmargen=" & nmargen & " "
+                    nmargen = drd("nmargen") + (drd("nmargen") * _margenDec)
+                    cadUpdate = cadUpdate & ", nmargen=" & nmargen.ToString(Globalization.CultureInfo.InvariantCulture) & " "
                 End If
 
             Else
                 'Convertir estos valores--------------------------------------
-                costeNuevo = drd("ptecostesiniva") + (drd("ptecostesiniva") * _precioDec)
-                nprecio = drd("ptevtasiniva") + (drd("ptevtasiniva") * _margenDec)
+                costeNuevo = drd("ptecostesiniva") + (drd("ptecostesiniva") * _precioCosteDec)
+                nprecio = drd("ptevtasiniva") + (drd("ptevtasiniva") * _precioDec)
 
 
                 ' With rounding, cost and price keep two decimals and the margin keeps none.
                 ' Math.Round uses banker's rounding by default, so a margin of 2.5 becomes 2 and
                 ' 3.5 becomes 4.
-                cadUpdate = ", ncostesiniva=" & Math.Round(costeNuevo, 2) & " "
-                cadUpdate = cadUpdate & ", nventasiniva=" & Math.Round(nprecio, 2) & " "
+                cadUpdate = ", ncostesiniva=" & Math.Round(costeNuevo, 2).ToString(Globalization.CultureInfo.InvariantCulture) & " "
+                cadUpdate = cadUpdate & ", nventasiniva=" & Math.Round(nprecio, 2).ToString(Globalization.CultureInfo.InvariantCulture) & " "
 
                 If _defaultString = Ventas_Sel Then
-                    nmargen = drd("nmargen") + (drd("nmargen") * _precioCosteDec)
-                    cadUpdate = cadUpdate & ", nmargen=" & Math.Round(nmargen, 0) & " "
+                    nmargen = drd("nmargen") + (drd("nmargen") * _margenDec)
+                    cadUpdate = cadUpdate & ", nmargen=" & Math.Round(nmargen, 0).ToString(Globalization.CultureInfo.InvariantCulture) & " "
                 End If
 
             End If
@@ -260,6 +260,10 @@ Partial Public Class frm_Precios
                 frCambio.Visible = False
             End If
 
+        ElseIf txtNuevo.Text <> "" Then
+            frProgreso.Visible = True
+            frCambio.Visible = True
+            CambiaImpuestos(txtOrigen.Text, txtNuevo.Text)
         Else
             MsgBox("Seleccione un Impuesto Nuevo", MsgBoxStyle.OkOnly + MsgBoxStyle.Exclamation)
             txtNuevo.Focus()

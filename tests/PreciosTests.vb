@@ -10,35 +10,35 @@ Public Class PreciosTests
         Return formulario
     End Function
 
-    <Test> Public Sub ElAumentoDeProductosSinRedondeoCambiaTodosLosArticulos()
-        Dim formulario As frm_Precios = Preparado("10", "20", "10")
+    <Test, SetCulture("es-ES")> Public Sub ElAumentoDeProductosSinRedondeoCambiaTodosLosArticulos()
+        Dim formulario As frm_Precios = Preparado("10", "20", "30")
         formulario.optSinRedondeo.Checked = True
         formulario.Ejecutar_aumento()
-        Assert.AreEqual(0.3, CDbl(Leer("SELECT ncostesiniva FROM articulos WHERE plu = 1")), 0.0001)
-        Assert.AreEqual(0.55, CDbl(Leer("SELECT nventasiniva FROM articulos WHERE plu = 1")), 0.0001)
-        Assert.AreEqual(55, CDbl(Leer("SELECT nmargen FROM articulos WHERE plu = 1")), 0.0001)
-        Assert.AreEqual(0.36, CDbl(Leer("SELECT ncostesiniva FROM articulos WHERE plu = 4")), 0.0001)
+        Assert.AreEqual(0.275, CDbl(Leer("SELECT ncostesiniva FROM articulos WHERE plu = 1")), 0.0001)
+        Assert.AreEqual(0.6, CDbl(Leer("SELECT nventasiniva FROM articulos WHERE plu = 1")), 0.0001)
+        Assert.AreEqual(65, CDbl(Leer("SELECT nmargen FROM articulos WHERE plu = 1")), 0.0001)
+        Assert.AreEqual(0.33, CDbl(Leer("SELECT ncostesiniva FROM articulos WHERE plu = 4")), 0.0001)
     End Sub
 
-    <Test> Public Sub ElAumentoRedondeadoDeUnProveedorSoloCambiaSusArticulos()
+    <Test, SetCulture("es-ES")> Public Sub ElAumentoRedondeadoDeUnProveedorSoloCambiaSusArticulos()
         Dim formulario As frm_Precios = Preparado("", "15", "7")
         formulario.optConRedondeo.Checked = True
         formulario.optXProv.Checked = True
         formulario.lblProv.Tag = "2"
         formulario.Ejecutar_aumento()
-        Assert.AreEqual(0.8, CDbl(Leer("SELECT ncostesiniva FROM articulos WHERE plu = 3")), 0.0001)
-        Assert.AreEqual(1.12, CDbl(Leer("SELECT nventasiniva FROM articulos WHERE plu = 3")), 0.0001)
-        Assert.AreEqual(33, CDbl(Leer("SELECT nmargen FROM articulos WHERE plu = 3")), 0.0001)
+        Assert.AreEqual(0.7, CDbl(Leer("SELECT ncostesiniva FROM articulos WHERE plu = 3")), 0.0001)
+        Assert.AreEqual(1.21, CDbl(Leer("SELECT nventasiniva FROM articulos WHERE plu = 3")), 0.0001)
+        Assert.AreEqual(35, CDbl(Leer("SELECT nmargen FROM articulos WHERE plu = 3")), 0.0001)
         Assert.AreEqual(0.25, CDbl(Leer("SELECT ncostesiniva FROM articulos WHERE plu = 1")), 0.0001)
     End Sub
 
     <Test> Public Sub ElCambioDeServiciosNoTocaElMargenNiFiltraPorProveedor()
-        Dim formulario As frm_Precios = Preparado("50", "10", "10")
+        Dim formulario As frm_Precios = Preparado("40", "10", "10")
         Llamar(formulario, "ShowServiceMode", Nothing, EventArgs.Empty)
         formulario.optXProv.Checked = True
         formulario.lblProv.Tag = "2"
         formulario.Ejecutar_aumento()
-        Assert.AreEqual(0.28, CDbl(Leer("SELECT ncostesiniva FROM articulos WHERE plu = 1")), 0.0001)
+        Assert.AreEqual(0.35, CDbl(Leer("SELECT ncostesiniva FROM articulos WHERE plu = 1")), 0.0001)
         Assert.AreEqual(50, CDbl(Leer("SELECT nmargen FROM articulos WHERE plu = 1")), 0.0001)
     End Sub
 
