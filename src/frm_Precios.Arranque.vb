@@ -15,12 +15,12 @@ Imports EmbeddedData
 Partial Public Class frm_Precios
     Inherits System.Windows.Forms.Form
 
-    Private _numericSetting As Integer = ResourceReader.ReadInt(1388)
-    Private _boolSetting As Boolean = ResourceReader.ReadInt(1392) <> 0
-    Private _currentTax As String = ""
+    Private _defaultValuesMode As Integer = ResourceReader.ReadInt(1388)
+    Private _loadEnabled As Boolean = ResourceReader.ReadInt(1392) <> 0
+    Private _generationDate As String = ""
     Private _longSetting As Long = ResourceReader.ReadInt(1396)
     Private _lastSearchText As String = ""
-    Private _defaultString As String = StringTable.GetString(3501)
+    Private _priceMode As String = StringTable.GetString(3501)
 
     Public Sub New(conexion As OleDbConnection, disco As String, proc As String, tamaño As Utilidades.Redimensionar, idiomaTrad As String)
         MyBase.New()

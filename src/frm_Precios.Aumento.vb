@@ -42,9 +42,9 @@ Partial Public Class frm_Precios
         Dim nprecio, nmargen, costeNuevo As Double
         Dim drd As DataTableReader
 
-        ' If _defaultString matches neither constant, txt stays empty and is still passed as the
+        ' If _priceMode matches neither constant, txt stays empty and is still passed as the
         ' first argument of every update.
-        Select Case _defaultString
+        Select Case _priceMode
             Case Ventas_Sel
                 txt = "con Precio Venta Sin Iva,"
             Case Coste_Sel
@@ -54,7 +54,7 @@ Partial Public Class frm_Precios
         cadConsulta = "Select plu, ptecostesiniva, ptevtasiniva, nmargen, '" & txt & "' as descripcion from articulos"
         ' The supplier filter applies only in sale-price mode with optXProv checked; in every
         ' other case all articles are read.
-        If _defaultString = Ventas_Sel Then
+        If _priceMode = Ventas_Sel Then
             If optXProv.Checked Then
                 cadConsulta = cadConsulta & " where proveedor = " & lblProv.Tag
             End If
@@ -74,7 +74,7 @@ Partial Public Class frm_Precios
 
                 ' The margin is recalculated only in sale-price mode; in cost mode nmargen is left
                 ' out of the update.
-                If _defaultString = Ventas_Sel Then
+                If _priceMode = Ventas_Sel Then
                     nmargen = drd("nmargen") + (drd("nmargen") * _margenDec)
                     cadUpdate = cadUpdate & ", nmargen=" & nmargen.ToString(Globalization.CultureInfo.InvariantCulture) & " "
                 End If
@@ -91,7 +91,7 @@ Partial Public Class frm_Precios
                 cadUpdate = ", ncostesiniva=" & Math.Round(costeNuevo, 2).ToString(Globalization.CultureInfo.InvariantCulture) & " "
                 cadUpdate = cadUpdate & ", nventasiniva=" & Math.Round(nprecio, 2).ToString(Globalization.CultureInfo.InvariantCulture) & " "
 
-                If _defaultString = Ventas_Sel Then
+                If _priceMode = Ventas_Sel Then
                     nmargen = drd("nmargen") + (drd("nmargen") * _margenDec)
                     cadUpdate = cadUpdate & ", nmargen=" & Math.Round(nmargen, 0).ToString(Globalization.CultureInfo.InvariantCulture) & " "
                 End If
@@ -101,7 +101,7 @@ Partial Public Class frm_Precios
 
             ' One update per article row, matched by its plu; every fragment in cadUpdate begins
             ' with a comma.
-            Database.Update_BD_Local(txt, cadUpdate, _currentTax, _boolSetting, "plu=" & drd("plu"), False, "", "", "", 2)
+            Database.Update_BD_Local(txt, cadUpdate, _generationDate, _loadEnabled, "plu=" & drd("plu"), False, "", "", "", 2)
 
         End While
 

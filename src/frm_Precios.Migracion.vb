@@ -1,6 +1,6 @@
 ' Declares the controls of a form for changing product prices in bulk and loads the migration
 ' state the form works from. CargarDatosMigracion reads a configuration flag and the first row of
-' a generations query into the shared fields _boolSetting and _currentTax. The cancel handler sets
+' a generations query into the fields _loadEnabled and _generationDate. The cancel handler sets
 ' _instance to DialogResults.Null before closing, so code that reads _instance after the form
 ' closes can tell that the user cancelled.
 Imports Declarações
@@ -12,15 +12,15 @@ Partial Public Class frm_Precios
     Inherits System.Windows.Forms.Form
 
     ''' <summary>
-    ''' Sets _boolSetting from either the migration-load or the regeneration-load setting, and sets
-    ''' _currentTax to empty or to the row's FechaGeneracion, depending on NumeroRegeneracion.
+    ''' Sets _loadEnabled from either the migration-load or the regeneration-load setting, and sets
+    ''' _generationDate to empty or to the row's FechaGeneracion, depending on NumeroRegeneracion.
     ''' </summary>
     Public Sub CargarDatosMigracion()
 
         ' Defaults are set before the query, so they stay in place when the query returns no row
         ' or NumeroRegeneracion matches none of the compared values.
-        _currentTax = ""
-        _boolSetting = (Configuracion.LeerConfiguracion(Variables.COM_CargaMigracion) <> 0)
+        _generationDate = ""
+        _loadEnabled = (Configuracion.LeerConfiguracion(Variables.COM_CargaMigracion) <> 0)
 
         ' Only the first row is read, and any further rows are ignored.
         Dim tabla As DataTableReader = Database.ConsultaBD_DataTableReader(consultaGeneracionesIncrementales)
@@ -29,26 +29,26 @@ Partial Public Class frm_Precios
             ' A null NumeroRegeneracion must be tested here, before the string comparisons below,
             ' and keeps the migration-load defaults.
             If IsDBNull(tabla("NumeroRegeneracion")) Then
-                _boolSetting = (Configuracion.LeerConfiguracion(Variables.COM_CargaMigracion) <> 0)
-                _currentTax = ""
+                _loadEnabled = (Configuracion.LeerConfiguracion(Variables.COM_CargaMigracion) <> 0)
+                _generationDate = ""
             Else
                 ' An empty NumeroRegeneracion gives the same result as null. It then fails both
                 ' comparisons below, so the defaults are not overwritten.
                 If tabla("NumeroRegeneracion") = "" Then
-                    _boolSetting = (Configuracion.LeerConfiguracion(Variables.COM_CargaMigracion) <> 0)
-                    _currentTax = ""
+                    _loadEnabled = (Configuracion.LeerConfiguracion(Variables.COM_CargaMigracion) <> 0)
+                    _generationDate = ""
                 End If
 
                 ' A value equal to CadenaGeneracion or CadenaRegeneracion switches to the
                 ' regeneration-load setting and takes FechaGeneracion as text. Both cases set
                 ' identical values.
                 If tabla("NumeroRegeneracion") = CadenaGeneracion Then
-                    _boolSetting = (Configuracion.LeerConfiguracion(Variables.COM_CargaRegeneracion) <> 0)
-                    _currentTax = CStr(tabla("FechaGeneracion"))
+                    _loadEnabled = (Configuracion.LeerConfiguracion(Variables.COM_CargaRegeneracion) <> 0)
+                    _generationDate = CStr(tabla("FechaGeneracion"))
                 End If
                 If tabla("NumeroRegeneracion") = CadenaRegeneracion Then
-                    _boolSetting = (Configuracion.LeerConfiguracion(Variables.COM_CargaRegeneracion) <> 0)
-                    _currentTax = CStr(tabla("FechaGeneracion"))
+                    _loadEnabled = (Configuracion.LeerConfiguracion(Variables.COM_CargaRegeneracion) <> 0)
+                    _generationDate = CStr(tabla("FechaGeneracion"))
                 End If
             End If
 

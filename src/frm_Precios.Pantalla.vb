@@ -1,6 +1,6 @@
 ' Runs a price-update screen. On load it creates the database wrapper, reads stored defaults and
 ' builds one touch button per supplier row. It then switches to product mode and hides services
-' for certain licence types. The three mode buttons set _defaultString to "PVP" or "PVO", or show
+' for certain licence types. The three mode buttons set _priceMode to Ventas_Sel or Coste_Sel, or show
 ' the tax grid, and each one recolours the buttons and sets the voice audio id. Choosing a
 ' supplier stores its code in lblProv.Tag and its name in lblProv.Text. Accepting checks the
 ' licence type first, then asks for two confirmations before calling Ejecutar_aumento.
@@ -40,14 +40,14 @@ Partial Public Class frm_Precios
 
         '<<controlamos si activamos o no los valores X defecto
         oDatareader = Database.ConsultaBD_DataTableReader("SELECT TDEF FROM TTIP WHERE NTIP = 1")
-        ' A null TDEF becomes 0. If no row is returned, _numericSetting keeps whatever value it
+        ' A null TDEF becomes 0. If no row is returned, _defaultValuesMode keeps whatever value it
         ' already had.
-        If oDatareader.Read Then _numericSetting = IIf(IsDBNull(oDatareader("TDEF")), 0, oDatareader("TDEF"))
+        If oDatareader.Read Then _defaultValuesMode = IIf(IsDBNull(oDatareader("TDEF")), 0, oDatareader("TDEF"))
         oDatareader = Database.ConsultaBD_DataTableReader("SELECT TNAC, SNAC  FROM TDEC  WHERE NDEC = 2")
         If oDatareader.Read Then
             _isReady = oDatareader("TNAC")
             ' A null SNAC falls back to "EUR".
-            _statusText = IIf(IsDBNull(oDatareader("SNAC")), "EUR", oDatareader("SNAC"))
+            _currencyCode = IIf(IsDBNull(oDatareader("SNAC")), "EUR", oDatareader("SNAC"))
         End If
 
         ' Single quotes in the key are doubled so the key stays inside the SQL literal. For
@@ -99,8 +99,8 @@ Partial Public Class frm_Precios
         ' Assigning 0 to Visible converts to False.
         frCoste.Visible = 0
         Panel3.Visible = 0
-        ' CheckLicense tests for "PVP" to take the product branch.
-        _defaultString = "PVP"
+        ' CheckLicense tests for Ventas_Sel to take the product branch.
+        _priceMode = Ventas_Sel
         cmdServicios.BackColor = _colorizer.ObtenercolorFondoBoton
         cmdImpuesto.BackColor = _colorizer.ObtenercolorFondoBoton
         cmdProductos.BackColor = _colorizer.ObtenercolorZoom4
@@ -116,7 +116,7 @@ Partial Public Class frm_Precios
         Group_frProveedores.Visible = False
         frCoste.Visible = 0
         Panel3.Visible = 0
-        _defaultString = "PVO"
+        _priceMode = Coste_Sel
         cmdServicios.BackColor = _colorizer.ObtenercolorZoom4
         cmdImpuesto.BackColor = _colorizer.ObtenercolorFondoBoton
         cmdProductos.BackColor = _colorizer.ObtenercolorFondoBoton
@@ -131,7 +131,7 @@ Partial Public Class frm_Precios
 
         Group_frProveedores.Visible = False
         ' The grid is reloaded on every click and made visible only after it has loaded.
-        ' _defaultString is not changed here, so it keeps the last product or service value.
+        ' _priceMode is not changed here, so it keeps the last product or service value.
         Call LoadTaxGrid()
         group_frImpuestos.Visible = True
         cmdServicios.BackColor = _colorizer.ObtenercolorFondoBoton
@@ -249,16 +249,16 @@ Partial Public Class frm_Precios
             Me.Close()
             Exit Sub
         End If
-        ' "PVP" and "PVO" go through the same two prompts. Any other value of _defaultString does
+        ' Ventas_Sel and Coste_Sel go through the same two prompts. Any other value of _priceMode does
         ' nothing.
-        If _defaultString = "PVP" Then
+        If _priceMode = Ventas_Sel Then
             If MsgBox("¿Está seguro? ", vbYesNo + vbDefaultButton1, "Precios") = vbYes Then
                 If MsgBox("¿Desea codificar los grupos de productos por código?", vbYesNo + vbDefaultButton1, "Precios") = vbYes Then
                     ' Ejecutar_aumento runs only when both prompts are answered Yes.
                     Call Ejecutar_aumento()
                 End If
             End If
-        ElseIf _defaultString = "PVO" Then
+        ElseIf _priceMode = Coste_Sel Then
             If MsgBox("¿Está seguro? ", vbYesNo + vbDefaultButton1, "Precios") = vbYes Then
                 If MsgBox("¿Desea codificar los grupos de productos por código?", vbYesNo + vbDefaultButton1, "Precios") = vbYes Then
                     Call Ejecutar_aumento()

@@ -137,7 +137,7 @@ Partial Public Class frm_Precios
     ''' Database are ordinary private members of the form.
     ''' </summary>
     Private _isReady As Boolean
-    Private _statusText As String
+    Private _currencyCode As String
 
     Private Database As Utilidades.ConexionBD
 

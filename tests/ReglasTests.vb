@@ -10,16 +10,16 @@ Public Class ReglasTests
         Dim formulario As frm_Precios = Abrir("EMPLOY_ivaOk")
         Leer("UPDATE GeneracionesIncrementales SET NumeroRegeneracion = " & numero)
         formulario.CargarDatosMigracion()
-        Assert.AreEqual(fecha, Campo(formulario, "_currentTax"))
+        Assert.AreEqual(fecha, Campo(formulario, "_generationDate"))
     End Sub
 
     <Test> Public Sub LosDatosInicialesTomanSusValoresYSusRespaldos()
         Dim formulario As frm_Precios = Abrir("EMPLOY_ivaOk")
         Leer("UPDATE TDEC SET SNAC = 'USD'")
         formulario.CargarDatosIniciales()
-        Assert.AreEqual({1, "USD", 5L}, {Campo(formulario, "_numericSetting"), Campo(formulario, "_statusText"), Campo(formulario, "_longSetting")})
+        Assert.AreEqual({1, "USD", 5L}, {Campo(formulario, "_defaultValuesMode"), Campo(formulario, "_currencyCode"), Campo(formulario, "_longSetting")})
         Leer("UPDATE TTIP SET TDEF = NULL; UPDATE TDEC SET SNAC = NULL; DELETE FROM TAUT")
         formulario.CargarDatosIniciales()
-        Assert.AreEqual({0, "EUR", 5L}, {Campo(formulario, "_numericSetting"), Campo(formulario, "_statusText"), Campo(formulario, "_longSetting")})
+        Assert.AreEqual({0, "EUR", 5L}, {Campo(formulario, "_defaultValuesMode"), Campo(formulario, "_currencyCode"), Campo(formulario, "_longSetting")})
     End Sub
 End Class
