@@ -234,7 +234,7 @@ Partial Public Class frm_Precios
     ''' Runs on Button3 click and performs the checks in a fixed order: licence, then code length,
     ''' then confirmation.
     ''' </summary>
-    Private Sub OnFormLoad(sender As Object, e As EventArgs) Handles Button3.Click
+    Private Sub OnChangeTaxClick(sender As Object, e As EventArgs) Handles Button3.Click
         Dim uf As New Utilidades1(Database, LicenseKey, ProductCode, TaxType, Application.StartupPath)
         ' A failed licence check shows the expiry form modally, then clears the shared instance
         ' and closes the form, so nothing else runs.

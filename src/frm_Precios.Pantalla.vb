@@ -11,7 +11,7 @@ Imports PanelTactil
 Partial Public Class frm_Precios
     Inherits System.Windows.Forms.Form
 
-    Private Sub OnFormLoad2(ByVal sender As Object, ByVal e As System.EventArgs) Handles MyBase.Load
+    Private Sub OnFormLoad(ByVal sender As Object, ByVal e As System.EventArgs) Handles MyBase.Load
         ' Database has to exist before PantallaInicial, because all three loaders it calls run
         ' their queries through it.
         Database = New ConexionBD(OleConnection)
@@ -65,7 +65,7 @@ Partial Public Class frm_Precios
         ' For example, "Cambio Precios" opens ayuda\cambioprecios.chm under the startup path.
         _resizer.AbrirAyuda(Dir, Application.StartupPath & "\ayuda\" & LCase(Replace(lblTitulo.Text, " ", "")) & ".chm")
     End Sub
-    Private Sub OpenMainForm(ByVal sender As Object, ByVal e As System.EventArgs) Handles Bandera.Click
+    Private Sub OpenRegionalSettings(ByVal sender As Object, ByVal e As System.EventArgs) Handles Bandera.Click
         Dim frmregional As ConfRegional.frm_Principal
         ' Show is modeless, so this price screen stays usable while the regional settings form is
         ' open.
@@ -82,7 +82,7 @@ Partial Public Class frm_Precios
     Private Sub ApplyTextBoxColor(ByVal sender As Object, ByVal e As System.EventArgs) Handles txtCoste.LostFocus, txtMargen.LostFocus, txtPrecio.LostFocus
         sender.BackColor = _colorizer.ObtenercolorTextBox
     End Sub
-    Private Sub OnDetailsChanged(ByVal sender As Object, ByVal e As System.EventArgs) Handles txtCoste.TextChanged, txtMargen.TextChanged, txtPrecio.TextChanged
+    Private Sub OnAmountTextChanged(ByVal sender As Object, ByVal e As System.EventArgs) Handles txtCoste.TextChanged, txtMargen.TextChanged, txtPrecio.TextChanged
 
     End Sub
 
@@ -99,7 +99,7 @@ Partial Public Class frm_Precios
         ' Assigning 0 to Visible converts to False.
         frCoste.Visible = 0
         Panel3.Visible = 0
-        ' CheckLicense tests for Ventas_Sel to take the product branch.
+        ' OnAcceptClick tests for Ventas_Sel to take the product branch.
         _priceMode = Ventas_Sel
         cmdServicios.BackColor = _colorizer.ObtenercolorFondoBoton
         cmdImpuesto.BackColor = _colorizer.ObtenercolorFondoBoton
@@ -238,7 +238,7 @@ Partial Public Class frm_Precios
         Group_frProveedores.Visible = False
     End Sub
     '<<ABRIMOS El programa de ampliacion de licencia
-    Private Sub CheckLicense(ByVal sender As Object, ByVal e As System.EventArgs) Handles cmdAceptar.Click
+    Private Sub OnAcceptClick(ByVal sender As Object, ByVal e As System.EventArgs) Handles cmdAceptar.Click
         Dim oUtil As New Utilidades1(Database, LicenseKey, ProductCode, TaxType, Application.StartupPath)
         ' Licence type 1 shows the expiry dialog, clears _instance and closes the form, returning
         ' before any price is changed.

@@ -3,7 +3,7 @@ Imports Precios
 Public Class ArranqueTests
     <Test> Public Sub ElArranqueLeeLosDatosYMuestraUnBotonPorProveedor()
         Dim formulario As New frm_Precios()
-        Llamar(formulario, "OnFormLoad2", Nothing, EventArgs.Empty)
+        Llamar(formulario, "OnFormLoad", Nothing, EventArgs.Empty)
         Assert.AreEqual(3, formulario.panelProveedores.Controls.OfType(Of PanelTactil.ObjetoPanel).Count)
         Assert.AreEqual("EMPLOY_ivaOk", Campo(formulario, "TaxType"))
     End Sub

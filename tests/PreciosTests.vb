@@ -3,7 +3,7 @@ Imports Precios
 Public Class PreciosTests
     Private Function Preparado(coste As String, precio As String, margen As String) As frm_Precios
         Dim formulario As frm_Precios = Abrir("EMPLOY_ivaOk")
-        Llamar(formulario, "OnFormLoad2", Nothing, EventArgs.Empty)
+        Llamar(formulario, "OnFormLoad", Nothing, EventArgs.Empty)
         formulario.txtCoste.Text = coste
         formulario.txtPrecio.Text = precio
         formulario.txtMargen.Text = margen
