@@ -211,51 +211,50 @@ Partial Public Class frm_Precios
     End Sub
 
     ''' <summary>
-    ''' Immutable holder of five strings, set only through the constructor and exposed through
-    ''' read-only properties.
+    ''' A supplier of the touch panel: its code, name, description, photo and photo path.
     ''' </summary>
-    Private Class AppInfo
-        Private _firstValue As String
-        Private _secondValue As String
-        Private _thirdValue As String
-        Private _fourthValue As String
-        Private _fifthValue As String
+    Private Class SupplierInfo
+        Private _code As String
+        Private _name As String
+        Private _description As String
+        Private _photo As String
+        Private _photoPath As String
 
-        Public Sub New(first As String, second As String, third As String, fourth As String, fifth As String)
-            _firstValue = first
-            _secondValue = second
-            _thirdValue = third
-            _fourthValue = fourth
-            _fifthValue = fifth
+        Public Sub New(code As String, name As String, description As String, photo As String, photoPath As String)
+            _code = code
+            _name = name
+            _description = description
+            _photo = photo
+            _photoPath = photoPath
         End Sub
 
-        Public ReadOnly Property FirstValue As String
+        Public ReadOnly Property Code As String
             Get
-                Return _firstValue
+                Return _code
             End Get
         End Property
 
-        Public ReadOnly Property SecondValue As String
+        Public ReadOnly Property Name As String
             Get
-                Return _secondValue
+                Return _name
             End Get
         End Property
 
-        Public ReadOnly Property ThirdValue As String
+        Public ReadOnly Property Description As String
             Get
-                Return _thirdValue
+                Return _description
             End Get
         End Property
 
-        Public ReadOnly Property FourthValue As String
+        Public ReadOnly Property Photo As String
             Get
-                Return _fourthValue
+                Return _photo
             End Get
         End Property
 
-        Public ReadOnly Property FifthValue As String
+        Public ReadOnly Property PhotoPath As String
             Get
-                Return _fifthValue
+                Return _photoPath
             End Get
         End Property
     End Class

@@ -186,8 +186,7 @@ Partial Public Class frm_Precios
             Else
                 ' Wraps the position to the range 0–23. Positions 0 to 3 take the back colours of
                 ' fr_Zoom4 down to fr_Zoom1.
-                Dim iPos As Integer = iPosicion Mod 24
-                objpanel_Prov.ColorBoton = GetZoomColor(iPos)
+                objpanel_Prov.ColorBoton = GetZoomColor(iPosicion Mod 24)
             End If
             objpanel_Prov.AlineacionTextoLabel = ContentAlignment.MiddleCenter
             objpanel_Prov.ColorLetraLabel = lblTitulo.ForeColor
@@ -195,10 +194,10 @@ Partial Public Class frm_Precios
             objpanel_Prov.FuenteTextoBoton = New System.Drawing.Font("Arial", 9, FontStyle.Regular)
             objpanel_Prov.TextoBoton = oDatareader("NPRO")
             objpanel_Prov.Anchor = AnchorStyles.Bottom Or AnchorStyles.Left Or AnchorStyles.Right Or AnchorStyles.Top
-            ' OnSupplierClicked later copies FirstValue of this object into lblProv.Tag and
-            ' SecondValue into lblProv.Text.
-            Dim newlista As New AppInfo(oDatareader("CPRO").ToString, oDatareader("NPRO").ToString, oDatareader("DESPRO").ToString, oDatareader("FOTOART").ToString, oDatareader("RUTAFTO").ToString)
-            objpanel_Prov.Valor = newlista
+            ' OnSupplierClicked later copies Code of this object into lblProv.Tag and
+            ' Name into lblProv.Text.
+            Dim proveedor As New SupplierInfo(oDatareader("CPRO").ToString, oDatareader("NPRO").ToString, oDatareader("DESPRO").ToString, oDatareader("FOTOART").ToString, oDatareader("RUTAFTO").ToString)
+            objpanel_Prov.Valor = proveedor
             AddHandler objpanel_Prov.ClickBoton, AddressOf OnSupplierClicked
             LLista.Add(objpanel_Prov)
             iPosicion += 1
@@ -222,16 +221,14 @@ Partial Public Class frm_Precios
         Return valor
     End Function
     Private Sub OnSupplierClicked(ByVal sender As Object, ByVal objpanel As PanelTactil.ObjetoPanel) Handles objpanel_Prov.ClickBoton
-        Dim tvalor As New PanelTactil.ObjetoPanel
-        tvalor = objpanel
         ' A DBNull value clears the selection, so no supplier code remains in Tag.
-        If tvalor.Valor Is DBNull.Value Then
+        If objpanel.Valor Is DBNull.Value Then
             lblProv.Tag = ""
             lblProv.Text = ""
         Else
-            Dim cLista As AppInfo = tvalor.Valor
-            lblProv.Tag = cLista.FirstValue
-            lblProv.Text = cLista.SecondValue
+            Dim proveedor As SupplierInfo = objpanel.Valor
+            lblProv.Tag = proveedor.Code
+            lblProv.Text = proveedor.Name
             lblProv.Visible = True
         End If
         ' The supplier group closes after any click, whether or not a supplier was set.
