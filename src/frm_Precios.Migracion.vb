@@ -1,8 +1,6 @@
-' Declares the controls of a form for changing product prices in bulk and loads the migration
-' state the form works from. CargarDatosMigracion reads a configuration flag and the first row of
-' a generations query into the fields _loadEnabled and _generationDate. The cancel handler sets
-' _instance to DialogResults.Null before closing, so code that reads _instance after the form
-' closes can tell that the user cancelled.
+' Loads the migration state the price form works from, and closes the form on cancel.
+' CargarDatosMigracion reads a configuration flag and the first row of a generations query into
+' the fields _loadEnabled and _generationDate. The cancel handler clears _instance before closing.
 Imports Declarações
 Imports Utilidades
 Imports PanelTactil
@@ -60,7 +58,7 @@ Partial Public Class frm_Precios
     ''' way.
     ''' </summary>
     Private Sub OnCancelarClick(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles cmdCancelar.Click, cmd_Salir.Click
-        _instance = DialogResults.Null
+        _instance = Nothing
 
         Me.Close()
 

@@ -6,10 +6,6 @@ Namespace Global.Declarações
         Public Const COM_CargaRegeneracion As String = "COM_CargaRegeneracion"
     End Class
 
-    Public Class DialogResults
-        Public Shared ReadOnly Null As Object = Nothing
-    End Class
-
     Public Module Generaciones
         Public Const consultaGeneracionesIncrementales As String = "SELECT NumeroRegeneracion, FechaGeneracion FROM GeneracionesIncrementales ORDER BY FechaGeneracion DESC"
         Public Const CadenaGeneracion As String = "GENERACION"
