@@ -56,7 +56,7 @@ Partial Public Class frm_Precios
         BarraCambio.Value = 25
 
         'Tablas de detalle de facturas
-        If TaxType = "OPENACCESS" = True Or TaxType.Contains("EMPLOY") Or TaxType = "DSE" = True Or TaxType = "MSDE" = True Or TaxType = "DESKTOP" = True Then
+        If TaxType = "OPENACCESS" Or TaxType.Contains("EMPLOY") Or TaxType = "DSE" Or TaxType = "MSDE" Or TaxType = "DESKTOP" Then
 
             'Facturas de venta
             resGra = resGra + Database.GrabacionBD("UPDATE FacturaLinea SET Porc_Iva=" & valorNuevo & " WHERE  Porc_Iva=" & valorAnt)
@@ -69,7 +69,7 @@ Partial Public Class frm_Precios
             BarraCambio.Value = 100
 
 
-        ElseIf TaxType.Contains("SQL") Or TaxType.Contains("ALMACENCHAPI") = True Then
+        ElseIf TaxType.Contains("SQL") Or TaxType.Contains("ALMACENCHAPI") Then
             'Facturas de venta
             resGra = resGra + Database.GrabacionBD("UPDATE [FacturaLinea] SET [Porc_Iva]=" & valorNuevo & " WHERE  [Porc_Iva]=" & valorAnt)
             BarraCambio.Value = 50

@@ -96,9 +96,8 @@ Partial Public Class frm_Precios
     Private Sub ShowProductMode(ByVal sender As Object, ByVal e As System.EventArgs) Handles cmdProductos.Click
         group_frImpuestos.Visible = False
         Group_frProveedores.Visible = False
-        ' Assigning 0 to Visible converts to False.
-        frCoste.Visible = 0
-        Panel3.Visible = 0
+        frCoste.Visible = False
+        Panel3.Visible = False
         ' OnAcceptClick tests for Ventas_Sel to take the product branch.
         _priceMode = Ventas_Sel
         cmdServicios.BackColor = _colorizer.ObtenercolorFondoBoton
@@ -114,8 +113,8 @@ Partial Public Class frm_Precios
     Private Sub ShowServiceMode(ByVal sender As Object, ByVal e As System.EventArgs) Handles cmdServicios.Click
         group_frImpuestos.Visible = False
         Group_frProveedores.Visible = False
-        frCoste.Visible = 0
-        Panel3.Visible = 0
+        frCoste.Visible = False
+        Panel3.Visible = False
         _priceMode = Coste_Sel
         cmdServicios.BackColor = _colorizer.ObtenercolorZoom4
         cmdImpuesto.BackColor = _colorizer.ObtenercolorFondoBoton
