@@ -132,8 +132,7 @@ Partial Public Class frm_Precios
 
 #Region "Coloreamos controles"
     Private Sub SetFocusColor(sender As Object, e As EventArgs) Handles txtNuevo.GotFocus
-        ' sender is Object, so BackColor is resolved late-bound at run time; SetTextBoxColor
-        ' restores the colour when focus leaves.
+        ' SetTextBoxColor restores the colour when focus leaves.
         sender.BackColor = _colorizer.ObtenerColor_Foco
     End Sub
 

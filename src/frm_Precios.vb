@@ -3,17 +3,13 @@
 ' several string and numeric settings, and a shared slot for one frm_Precios object. It also
 ' declares the screen's controls: cost, margin and price boxes, rounding and supplier-scope
 ' options, a tax grid, a progress bar, a touch panel for suppliers, a help button and a voice
-' control. The fields are only declared here, so none of them holds a value until it is assigned.
+' control.
 Imports System.Data.OleDb
 
 <Global.Microsoft.VisualBasic.CompilerServices.DesignerGenerated()> _
 Partial Public Class frm_Precios
     Inherits System.Windows.Forms.Form
 
-    ''' <summary>
-    ''' Class-level Dim fields default to Private access. The OleDbConnection type resolves through
-    ''' the System.Data.OleDb import, and the connection is held in two separate fields.
-    ''' </summary>
     Dim OleConnection As OleDbConnection
     Dim _reportConnection As OleDbConnection
     Dim _resizer As Utilidades.Redimensionar
@@ -21,10 +17,6 @@ Partial Public Class frm_Precios
 
     Dim LicenseKey As String
     Dim ProductCode As String
-    ''' <summary>
-    ''' Width and height are typed Double rather than Integer, so fractional values are kept without
-    ''' rounding between readings.
-    ''' </summary>
     Dim _lastWidth As Double
     Dim _lastHeight As Double
     Dim AppName As String
@@ -32,19 +24,13 @@ Partial Public Class frm_Precios
     Dim TaxType As String
     Private _languageManager As Utilidades.Idiomas
     ''' <summary>
-    ''' Because this field is Shared, there is one value for the type as a whole, and every
-    ''' frm_Precios object reads and writes the same slot. It stays Nothing until assigned.
+    ''' The one price window that Instance hands out; it is cleared when the window closes.
     ''' </summary>
     Private Shared _instance As frm_Precios
 
     'Required by the Windows Form Designer
     Private _components As System.ComponentModel.IContainer
 
-    ''' <summary>
-    ''' These Friend WithEvents fields are visible across the assembly. A method bound with a
-    ''' Handles clause follows the field, so assigning a new control to the field moves the handler
-    ''' to the new object.
-    ''' </summary>
     Friend WithEvents tmrIdiomas As System.Windows.Forms.Timer
     Friend WithEvents LblInfo_Zoom3 As System.Windows.Forms.Label
     Friend WithEvents LblInfo_Zoom4 As System.Windows.Forms.Label
@@ -95,10 +81,6 @@ Partial Public Class frm_Precios
     Friend WithEvents lblProv As System.Windows.Forms.Label
     Friend WithEvents Button1 As System.Windows.Forms.Button
     Friend WithEvents Label12 As System.Windows.Forms.Label
-    ''' <summary>
-    ''' This field uses the PanelTactil.PanelTactil control type instead of a standard Windows Forms
-    ''' control.
-    ''' </summary>
     Friend WithEvents panelProveedores As PanelTactil.PanelTactil
     Friend WithEvents Label13 As System.Windows.Forms.Label
     Friend WithEvents frCambio As System.Windows.Forms.Panel
@@ -123,19 +105,11 @@ Partial Public Class frm_Precios
     Friend WithEvents Group_Panel1 As System.Windows.Forms.GroupBox
     Friend WithEvents group_frImpuestos As System.Windows.Forms.GroupBox
     Friend WithEvents Group_frProveedores As System.Windows.Forms.GroupBox
-    ''' <summary>
-    ''' The help button and voice control come from the BotonAyuda and LocucionVoz types, and are
-    ''' wired like the other WithEvents controls.
-    ''' </summary>
     Friend WithEvents BotonAyuda1 As BotonAyuda.BotonAyuda
     Friend WithEvents LocucionVoz1 As LocucionVoz.LocucionVoz
     Friend WithEvents AssemblyNameLabel As System.Windows.Forms.Label
 
 #Region "Locución"
-    ''' <summary>
-    ''' The region only groups lines in the editor and does not change scope. These fields and
-    ''' Database are ordinary private members of the form.
-    ''' </summary>
     Private _isReady As Boolean
     Private _currencyCode As String
 
@@ -144,9 +118,7 @@ Partial Public Class frm_Precios
 #End Region
 
     ''' <summary>
-    ''' This field is declared WithEvents like the designer controls, so its events can be handled
-    ''' through Handles clauses. It is typed PanelTactil.ObjetoPanel, a different type from the
-    ''' PanelTactil.PanelTactil control held in panelProveedores.
+    ''' The supplier button last built for panelProveedores.
     ''' </summary>
     Friend WithEvents objpanel_Prov As PanelTactil.ObjetoPanel
 
